@@ -1,0 +1,31 @@
+Public NotInheritable Class AboutBoxCydeRio
+
+    Private Sub AboutBoxCydeRio_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        ' Set the title of the form.
+        Dim applicationTitle As String
+        ' An empty Title falls back to the assembly name with any extension removed, so
+        ' "Addin.dll" would give "About Addin".
+        If My.Application.Info.Title <> "" Then
+            applicationTitle = My.Application.Info.Title
+        Else
+            applicationTitle = System.IO.Path.GetFileNameWithoutExtension(My.Application.Info.AssemblyName)
+        End If
+        Me.Text = String.Format("About {0}", applicationTitle)
+        ' Initialize all of the text displayed on the About Box.
+        Me.LabelProductName.Text = My.Application.Info.ProductName
+        Me.LabelVersion.Text = String.Format("Version {0}", My.Application.Info.Version.ToString)
+        Me.LabelCopyright.Text = My.Application.Info.Copyright
+        Me.LabelCompanyName.Text = My.Application.Info.CompanyName
+        Me.TextBoxDescription.Text = My.Application.Info.Description
+    End Sub
+
+    ''' <summary>
+    ''' Closing here also covers the box when it is shown modeless, where the button's DialogResult
+    ''' would not close it.
+    ''' </summary>
+    Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
+        Me.Close()
+    End Sub
+
+End Class
