@@ -1,3 +1,4 @@
+Namespace My
 <Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
  Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "9.0.0.0"),  _
  Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
@@ -109,7 +110,6 @@ Partial Friend NotInheritable Class MySettings
     End Property
 End Class
 
-Namespace My
     
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
@@ -117,9 +117,9 @@ Namespace My
     Friend Module MySettingsProperty
         
         <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
-        Friend ReadOnly Property Settings() As Global.ShowInternationalTimes.MySettings
+        Friend ReadOnly Property Settings() As Global.ShowInternationalTimes.My.MySettings
             Get
-                Return Global.ShowInternationalTimes.MySettings.Default
+                Return Global.ShowInternationalTimes.My.MySettings.Default
             End Get
         End Property
     End Module

@@ -1,0 +1,71 @@
+Imports System.Globalization
+Imports Microsoft.Win32
+Imports OutlookHost
+Imports ShowInternationalTimes
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Each test starts from an empty location map and the default settings, opens appointments in
+''' the stand-in host as Outlook would, and closes its windows at the end.
+''' </summary>
+Public MustInherit Class HostTest
+    Implements IDisposable
+
+    Private ReadOnly _Windows As New List(Of InspectorWindow)
+
+    Protected Sub New()
+        Threading.Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture
+        Registry.CurrentUser.DeleteSubKeyTree("Software\CydeRio\Locations", False)
+        ShowInternationalTimes.My.MySettings.Default.Reset()
+    End Sub
+
+    ''' <summary>Opens an appointment file's lines in the host and shows its window.</summary>
+    Protected Function Open(ByVal ParamArray lines() As String) As InspectorWindow
+        Dim window As InspectorWindow = Host.Open(New AppointmentFile(lines))
+        _Windows.Add(window)
+        window.Show()
+        Application.DoEvents()
+        Return window
+    End Function
+
+    Friend Shared Function Regions(ByVal window As InspectorWindow) As WindowFormRegionCollection
+        Return Globals.FormRegions(window.Inspector)
+    End Function
+
+    Friend Shared Function Grid(ByVal window As InspectorWindow) As DataGridView
+        Return Regions(window).InternationalTimes.dgvTimes
+    End Function
+
+    ''' <summary>Stores location -> zone pairs in the registry map, through the add-in.</summary>
+    Protected Shared Sub Map(ByVal ParamArray pairs() As String)
+        Dim ds As DataSet = InternationalTimes.GetLocationsTimeZones()
+        For i As Integer = 0 To pairs.Length - 1 Step 2
+            ds.Tables("TZMap").Rows.Add(pairs(i), pairs(i + 1))
+        Next
+        InternationalTimes.SaveLocationsTimeZones(ds)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each window As InspectorWindow In _Windows
+            window.Close()
+        Next
+    End Sub
+End Class
+
+Friend Module Dialogs
+    ''' <summary>
+    ''' Runs answer on the first form of type T that shows, from this thread's message loop, so
+    ''' that a modal dialog opened after this call can be answered.
+    ''' </summary>
+    Friend Sub WhenShown(Of T As Form)(ByVal answer As Action(Of T))
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   Dim form As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                   If form Is Nothing Then Return
+                                   timer.Dispose()
+                                   answer(form)
+                               End Sub
+        timer.Start()
+    End Sub
+End Module
