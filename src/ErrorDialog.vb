@@ -22,7 +22,7 @@ Public Class ErrorDialog
         lCondition.Text = condition
         TextBox1.Text = condition & vbCrLf & vbCrLf & stackTrace
 
-        Return DialogResult.Abort
+        Return ShowDialog()
 
     End Function
 

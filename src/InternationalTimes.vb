@@ -220,7 +220,8 @@ Partial Public Class InternationalTimes
             'set the name to be shown in combobox (the displayed value is the textvalue) It only affects what shows up in the combobox when its open
 
             'v1.9.0
-            tzcell.DisplayMember = "DisplayName"
+            ' Mono's combo cell shows the value and commits the shown text, so both are the zone Id.
+            tzcell.DisplayMember = "ValueName"
 
             'v1.9.0
             tzcell.ValueMember = "ValueName"
@@ -306,7 +307,7 @@ Partial Public Class InternationalTimes
                 Dim s As String = CStr(dgvTimes.Rows(e.RowIndex).Cells("dgvTimeZone").Value)
 
                 ' A row whose zone cell was never set is skipped and keeps empty times.
-                If Not s Is Nothing Then
+                If s <> "" Then
                     ' Start is converted from the user's local zone into zone s. For example,
                     ' 09:00 local at UTC-05:00 becomes 15:00 in a UTC+01:00 zone. The date
                     ' column follows the converted value, so a late evening start can show the
@@ -364,11 +365,11 @@ Partial Public Class InternationalTimes
         ' dtAvailableTimeZones is sorted by CompareTimeZones, so row 0 is the zone with the
         ' most negative base offset. This assumes FormRegionShowing has filled the table with
         ' at least one row.
-        dgvTimes.Item(e.ColumnIndex, e.RowIndex).Value = dtAvailableTimeZones.Rows(0).Item("DisplayName")
+        dgvTimes.Item(e.ColumnIndex, e.RowIndex).Value = dtAvailableTimeZones.Rows(0).Item("ValueName")
         'Do not show the string, just set it to the first one in the sorted list 
     End Sub
 
-    Private Sub currentAppointment_PropertyChange(ByVal Name As String)
+    Private Sub currentAppointment_PropertyChange(ByVal Name As String) Handles currentApppointment.PropertyChange
         'v1.5.4 Refreshes the form region when a attendee or recipient has changed
         'v1.9.1 complete rewrite to set the timezones in the list with each change to the attendees and to reset the
         ' combobox each time a start or end time changes.
@@ -740,13 +741,12 @@ Partial Public Class InternationalTimes
         Dim failureToRead As Boolean
 
         Try
-            Dim sField(1) As String
-
             ' Values are written as "1", "2", ... in table order, each a two-string array of
             ' Location and TimeZone, and overwrite any earlier value with the same number. A
             ' three-row map writes values 1 to 3, the numbering GetLocationsTimeZones reads
             ' back.
             For Each dvr As DataRow In ds.Tables("TZMap").Rows
+                Dim sField(1) As String
                 sField(0) = CStr(dvr.Item("Location"))
                 sField(1) = CStr(dvr.Item("TimeZone"))
                 My.Computer.Registry.SetValue(sLocTZKey, CStr(pointer), sField)
@@ -920,6 +920,8 @@ Partial Public Class InternationalTimes
             ' Note: It is safe to try to remove a handle even if the handler is not currently attached 
 
             RemoveHandler GMT.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
+            ' Mono's combo cell leaves the first zone selected; start from the cell's own zone.
+            GMT.SelectedValue = dgvTimes.CurrentCell.Value
             AddHandler GMT.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
 
         End If
@@ -931,6 +933,8 @@ Partial Public Class InternationalTimes
         ' This is the ComboBox selection change event - just commit the value for the appointment to change immediately
 
         Dim combo As ComboBox = CType(sender, ComboBox)
+        ' A re-used combo is re-bound before EditingControlShowing: no zone is picked then.
+        If combo.SelectedIndex < 0 Or combo.ValueMember = "" Then Exit Sub
 
         'Set the value of the Cell to the Selected Value
         dgvTimes.CurrentCell.Value = combo.SelectedValue

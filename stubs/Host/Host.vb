@@ -45,6 +45,7 @@ Public Class InspectorWindow
     Public Sub New(ByVal file As AppointmentFile)
         Me.File = file
         Inspector = New Outlook.Inspector(file.Application, Me)
+        BindingContext = New BindingContext()
         Text = "Appointment"
         Size = New Size(900, 420)
         Dim fields As New TableLayoutPanel With {.Dock = DockStyle.Top, .ColumnCount = 2, .Height = 110}
