@@ -123,6 +123,7 @@ Public Class SelectTZ
             xtr.XmlResolver = Nothing
             xmlDoc.XmlResolver = Nothing
             xmlDoc.Load(xtr)
+            res.Close()
 
             ' Use these two lines if the xml has a namespace defined
             xmlnsManager = New Xml.XmlNamespaceManager(xmlDoc.NameTable)
@@ -186,6 +187,7 @@ Public Class SelectTZ
                     xtr.XmlResolver = Nothing
                     xmlDoc.XmlResolver = Nothing
                     xmlDoc.Load(xtr)
+                    res.Close()
 
                     Try
                         tz = xmlDoc.SelectSingleNode(timeZoneWebServiceXPath(tzWebServiceIndex)).InnerXml
@@ -201,6 +203,7 @@ Public Class SelectTZ
                         LogToStatusLog("Trying next time zone webservice.")
                     End If
                 End Try
+                tzWebServiceIndex += 1
             Next
 
         Catch ex As Exception
