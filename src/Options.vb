@@ -27,7 +27,7 @@ Public Class Options
       ' deletion throws, since the exception is ignored.
       resetTZ = True
       Dim key As String
-      key = "\Software\CydeRio\Locations"
+      key = "Software\CydeRio\Locations"
       Try
         My.Computer.Registry.CurrentUser.DeleteSubKeyTree(key)
 

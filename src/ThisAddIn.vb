@@ -26,6 +26,12 @@ Public Class ThisAddIn
     End Property
 
     Public Sub Startup()
+        ' Mono saves a setting still at its default as an empty value; give each its value, so
+        ' that saving one setting keeps the others.
+        For Each setting As Configuration.SettingsProperty In My.Settings.Properties
+            My.Settings(setting.Name) = My.Settings(setting.Name)
+        Next
+
         ' The data file ships beside the add-in.
         dsWebServices = New DataSet
         dsWebServices.ReadXml(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(ThisAddIn).Assembly.Location), "TZWebServices.xml"))

@@ -23,7 +23,10 @@ Public MustInherit Class HostTest
     Protected Sub New()
         Threading.Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture
         Registry.CurrentUser.DeleteSubKeyTree("Software\CydeRio\Locations", False)
-        ShowInternationalTimes.My.MySettings.Default.Reset()
+        Dim settings As ShowInternationalTimes.My.MySettings = ShowInternationalTimes.My.MySettings.Default
+        For Each setting As Configuration.SettingsProperty In settings.Properties
+            settings(setting.Name) = ComponentModel.TypeDescriptor.GetConverter(setting.PropertyType).ConvertFromInvariantString(CStr(setting.DefaultValue))
+        Next
         AddHandler _ErrorAnswerer.Tick, Sub()
                                             For Each dialog As ErrorDialog In Application.OpenForms.OfType(Of ErrorDialog)().Where(Function(f) f.Visible And f.DialogResult = DialogResult.None).ToList()
                                                 _Errors.Add(dialog.lCondition.Text)

@@ -9,9 +9,16 @@ Public Module Host
 
     <STAThread()> _
     Public Sub Main(ByVal args() As String)
+        ' Outlook is no .NET program: it loads the add-in into an AppDomain of its own, where no
+        ' entry assembly is known, so that My.Application.Info describes the add-in.
+        Dim addInDomain As AppDomain = AppDomain.CreateDomain("ShowInternationalTimes")
+        addInDomain.SetData("appointment", IO.Path.GetFullPath(If(args.Length > 0, args(0), IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sample.appointment"))))
+        addInDomain.DoCallBack(AddressOf Run)
+    End Sub
+
+    Private Sub Run()
         Application.EnableVisualStyles()
-        Dim path As String = If(args.Length > 0, args(0), IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sample.appointment"))
-        Application.Run(Open(New AppointmentFile(IO.File.ReadAllLines(path))))
+        Application.Run(Open(New AppointmentFile(IO.File.ReadAllLines(CStr(AppDomain.CurrentDomain.GetData("appointment"))))))
     End Sub
 
     ''' <summary>Loads the add-in and opens the appointment in an inspector window.</summary>
@@ -78,7 +85,7 @@ Public Class InspectorWindow
                                               file.ResolveRecipients(RequiredBox.Text, OptionalBox.Text)
                                               file.Appointment.OptionalAttendees = OptionalBox.Text
                                           End Sub
-        AddHandler Pages.SelectedIndexChanged, Sub() Pages.SelectedTab.Controls(0).Focus()
+        AddHandler Pages.SelectedIndexChanged, Sub() BeginInvoke(New Action(Sub() Pages.SelectedTab.Controls(0).Focus()))
         AddHandler Activated, Sub() Inspector.Activate()
         Inspector.Activate()
     End Sub

@@ -49,6 +49,15 @@ Namespace Microsoft.Office.Tools.Outlook
             OpenRegions.Remove(Me)
             RaiseEvent FormRegionClosed(Me, EventArgs.Empty)
         End Sub
+
+        ''' <summary>
+        ''' Outlook gives the focus to the region's own window; under Mono a user control passes it
+        ''' straight to a child, so the region is told here that it got the focus.
+        ''' </summary>
+        Protected Overrides Sub OnEnter(ByVal e As EventArgs)
+            MyBase.OnEnter(e)
+            OnGotFocus(e)
+        End Sub
     End Class
 
     Public Class FormRegionManifest
