@@ -42,6 +42,20 @@ Public MustInherit Class HostTest
         _Errors.Clear()
     End Function
 
+    ''' <summary>
+    ''' Answers the error dialog with Report Condition and closes the report mail's window;
+    ''' gives the mail's fields as that window showed them.
+    ''' </summary>
+    Protected Function ReportErrors() As Func(Of String)
+        ErrorAnswer = Sub(dialog) dialog.ReportCondition_Button.PerformClick()
+        Dim mail As String = Nothing
+        WhenShown(Of Form)(Sub(window)
+                               mail = window.Controls(0).Text
+                               window.Close()
+                           End Sub, Function(window) window.Text = "Outlook 2007 DIT Error Report")
+        Return Function() mail
+    End Function
+
     ''' <summary>Opens an appointment file's lines in the host and shows its window.</summary>
     Protected Function Open(ByVal ParamArray lines() As String) As InspectorWindow
         Dim window As InspectorWindow = Host.Open(New AppointmentFile(lines))

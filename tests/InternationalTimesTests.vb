@@ -145,16 +145,11 @@ Public Class InternationalTimesTests
         Assert.Equal({"Nothing to report."}, TakeErrors())
         Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(f) f.Text = "Outlook 2007 DIT Error Report")
 
-        ErrorAnswer = Sub(dialog) dialog.ReportCondition_Button.PerformClick()
-        Dim mail As String = Nothing
-        WhenShown(Of Form)(Sub(window)
-                               mail = window.Controls(0).Text
-                               window.Close()
-                           End Sub, Function(window) window.Text = "Outlook 2007 DIT Error Report")
+        Dim mail As Func(Of String) = ReportErrors()
         InternationalTimes.ShowError("The grid failed.", "at Grid()")
 
         Assert.Equal({"The grid failed."}, TakeErrors())
         Assert.Equal("To: error-reports@mail.example" & vbCrLf & "Subject: Outlook 2007 DIT Error Report" & vbCrLf & vbCrLf &
-                     ShowInternationalTimes.My.Resources.reportErrorPreamble & vbCrLf & "The grid failed." & vbCrLf & "at Grid()", mail)
+                     ShowInternationalTimes.My.Resources.reportErrorPreamble & vbCrLf & "The grid failed." & vbCrLf & "at Grid()", mail())
     End Sub
 End Class

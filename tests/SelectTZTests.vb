@@ -116,17 +116,12 @@ Public Class SelectTZTests
     Public Sub SelectTZErrorReportIsMailedThroughTheHost()
         Dim window = OpenMeeting()
         ChangeAttendees(window, "Kenji Sato", Sub(dialog) dialog.Cancel_Button.PerformClick())
-        ErrorAnswer = Sub(dialog) dialog.ReportCondition_Button.PerformClick()
-        Dim mail As String = Nothing
-        WhenShown(Of Form)(Sub(mailWindow)
-                               mail = mailWindow.Controls(0).Text
-                               mailWindow.Close()
-                           End Sub, Function(f) f.Text = "Outlook 2007 DIT Error Report")
+        Dim mail As Func(Of String) = ReportErrors()
 
         SelectTZ.ShowError("The lookup failed.", "at Lookup()")
 
         Assert.Equal({"The lookup failed."}, TakeErrors())
-        Assert.StartsWith("To: error-reports@support.example" & vbCrLf, mail)
-        Assert.EndsWith("The lookup failed." & vbCrLf & "at Lookup()", mail)
+        Assert.StartsWith("To: error-reports@support.example" & vbCrLf, mail())
+        Assert.EndsWith("The lookup failed." & vbCrLf & "at Lookup()", mail())
     End Sub
 End Class
