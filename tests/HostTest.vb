@@ -73,6 +73,11 @@ Public MustInherit Class HostTest
         Return Regions(window).InternationalTimes.dgvTimes
     End Function
 
+    ''' <summary>A grid row's cells, joined by " | ".</summary>
+    Friend Shared Function Cells(ByVal row As DataGridViewRow) As String
+        Return String.Join(" | ", row.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value)))
+    End Function
+
     ''' <summary>Stores location -> zone pairs in the registry map, through the add-in.</summary>
     Protected Shared Sub Map(ByVal ParamArray pairs() As String)
         Dim ds As DataSet = InternationalTimes.GetLocationsTimeZones()

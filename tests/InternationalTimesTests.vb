@@ -12,10 +12,6 @@ Public Class InternationalTimesTests
         Return Open(Meeting.Concat(lines).ToArray())
     End Function
 
-    Private Shared Function Cells(ByVal row As DataGridViewRow) As String
-        Return String.Join(" | ", row.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value)))
-    End Function
-
     <Fact()> _
     Public Sub GridShowsEachLocationsStartAndEndInItsZone()
         Map("Tokyo, Tokyo, Japan", "Asia/Tokyo")

@@ -15,7 +15,7 @@ Public Class MatrixTests
         Return Regions(window).TimeZonesPage.dgvTZMatrix
     End Function
 
-    Private Shared Function Cells(ByVal row As DataGridViewRow) As String()
+    Private Shared Function CellValues(ByVal row As DataGridViewRow) As String()
         Return row.Cells.Cast(Of DataGridViewCell)().Take(row.DataGridView.Columns.Count).Select(Function(c) CStr(c.Value)).ToArray()
     End Function
 
@@ -32,8 +32,8 @@ Public Class MatrixTests
         Assert.Equal({"America/New_York", "", "Europe/Berlin", "", "Asia/Tokyo", ""}, hours.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.Name))
         Assert.Equal({TimeZoneInfo.Local.StandardName, "", "Berlin, Berlin, Germany", "", "Tokyo, Tokyo, Japan", ""}, hours.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.HeaderText))
         Assert.Equal(24, hours.Rows.Count)
-        Assert.Equal({"Wed", "07 AM", "Wed", "01 PM", "Wed", "09 PM"}, Cells(hours.Rows(0)))
-        Assert.Equal({"Thu", "06 AM", "Thu", "noon", "Thu", "08 PM"}, Cells(hours.Rows(23)))
+        Assert.Equal({"Wed", "07 AM", "Wed", "01 PM", "Wed", "09 PM"}, CellValues(hours.Rows(0)))
+        Assert.Equal({"Thu", "06 AM", "Thu", "noon", "Thu", "08 PM"}, CellValues(hours.Rows(23)))
         Raise(hours, "OnCellMouseEnter", New DataGridViewCellEventArgs(2, 4))
         Assert.Equal({4}, hours.SelectedRows.Cast(Of DataGridViewRow)().Select(Function(r) r.Index))
     End Sub

@@ -90,7 +90,7 @@ Public Class SelectTZTests
         Assert.Contains(log, Function(l) l.EndsWith(" : Trying next time zone webservice."))
         Assert.Contains(log, Function(l) l.EndsWith(" : <geonames><timezone><gmtOffset>9</gmtOffset></timezone></geonames>"))
         Assert.Contains(TimeZoneInfo.FindSystemTimeZoneById("Asia/Tokyo").DisplayName, listed)
-        Assert.Equal("Tokyo, Tokyo, Japan |  |  |  |  | ", String.Join(" | ", Grid(window).Rows(0).Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value))))
+        Assert.Equal("Tokyo, Tokyo, Japan |  |  |  |  | ", Cells(Grid(window).Rows(0)))
         Assert.Empty(InternationalTimes.GetLocationsTimeZones().Tables("TZMap").Rows)
     End Sub
 
