@@ -202,7 +202,8 @@ Partial Public Class InternationalTimes
             'now insert the sorted timezones in the combobox
             Dim z As TimeZoneInfo
             For Each z In sTzList
-                TZRow(0) = z.DisplayName
+                ' Mono's DisplayName is an abbreviation that many zones share; there the Id names the zone.
+                TZRow(0) = If(Type.GetType("Mono.Runtime") Is Nothing, z.DisplayName, z.Id)
                 TZRow(1) = z.Id
                 ' Only whole hours of the standard offset are kept, and daylight saving is
                 ' ignored: +05:30 is stored as 5 and -03:30 as -3.
@@ -220,8 +221,7 @@ Partial Public Class InternationalTimes
             'set the name to be shown in combobox (the displayed value is the textvalue) It only affects what shows up in the combobox when its open
 
             'v1.9.0
-            ' Mono's combo cell shows the value and commits the shown text, so both are the zone Id.
-            tzcell.DisplayMember = "ValueName"
+            tzcell.DisplayMember = "DisplayName"
 
             'v1.9.0
             tzcell.ValueMember = "ValueName"
@@ -592,6 +592,8 @@ Partial Public Class InternationalTimes
 
                     ' add the location's initial values
                     dgvTimes.Rows.Add(s)
+                    ' Mono begins the edit of a first row before its values are set: show them.
+                    dgvTimes.RefreshEdit()
                     dgvTimes.ClearSelection()
 
                     'Rerun to set the converted times into each row on screen
@@ -920,6 +922,10 @@ Partial Public Class InternationalTimes
             ' Note: It is safe to try to remove a handle even if the handler is not currently attached 
 
             RemoveHandler GMT.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
+            ' Mono gives each edit a new combo, bound to the zone list's one position that the
+            ' combos of earlier edits still follow and write into the current cell; a binding
+            ' context of its own keeps this combo apart.
+            GMT.BindingContext = New BindingContext()
             ' Mono's combo cell leaves the first zone selected; start from the cell's own zone.
             GMT.SelectedValue = dgvTimes.CurrentCell.Value
             AddHandler GMT.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged

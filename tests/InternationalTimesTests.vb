@@ -61,15 +61,19 @@ Public Class InternationalTimesTests
 
     <Fact()> _
     Public Sub PickingAZoneRecomputesTheRowAndAddsTheLocationToTheMap()
-        Dim window = OpenMeeting("Required: Kenji Sato", "Exchange: Kenji Sato | Tokyo | Tokyo | Japan")
+        Dim window = OpenMeeting("Required: Kenji Sato; Aino Virtanen", "Exchange: Kenji Sato | Tokyo | Tokyo | Japan",
+                                 "Exchange: Aino Virtanen | Helsinki | | Finland")
         Dim times As DataGridView = Grid(window)
 
         PickZone(times, 0, "Asia/Tokyo", endEdit:=False)
         Assert.Equal("Tokyo, Tokyo, Japan | 12/16/2026 | 23:00 | 12/17/2026 | 00:30 | Asia/Tokyo", Cells(times.Rows(0)))
         Assert.Empty(InternationalTimes.GetLocationsTimeZones().Tables("TZMap").Rows)
+        ' Opening the next row's list without picking ends the edit there with no zone.
+        times.CurrentCell = times.Rows(1).Cells("dgvTimeZone")
         times.EndEdit()
 
-        Assert.Equal("Tokyo, Tokyo, Japan=Asia/Tokyo", StoredMap())
+        Assert.Equal("Helsinki, , Finland |  |  |  |  | ", Cells(times.Rows(1)))
+        Assert.Equal("Tokyo, Tokyo, Japan=Asia/Tokyo; Helsinki, , Finland=", StoredMap())
         ' The matrix page can't convert into the row's zone while it has none.
         Assert.All(TakeErrors(), Sub(condition) Assert.Equal("The time zone ID '' was not found on the local computer.", condition))
         Dim nextWindow = OpenMeeting("Required: Kenji Sato", "Exchange: Kenji Sato | Tokyo | Tokyo | Japan")

@@ -12,7 +12,7 @@ Public Class SelectTZTests
 
     Private Function OpenMeeting(ByVal ParamArray lines() As String) As OutlookHost.InspectorWindow
         Return Open({"Start: 2026-12-16 09:00", "End: 2026-12-16 10:30",
-                     "Exchange: Anna Weber | Berlin | Berlin | Germany",
+                     "Contact: Maria Lopez | Sao Paulo | SP | Brazil",
                      "Exchange: Kenji Sato | Tokyo | Tokyo | Japan",
                      "Exchange: Zed Ward | Atlantis | | Nowhere"}.Concat(lines).ToArray())
     End Function
@@ -24,10 +24,6 @@ Public Class SelectTZTests
         Raise(window.RequiredBox, "OnValidated", EventArgs.Empty)
     End Sub
 
-    Private Shared Function FirstZoneNamed(ByVal displayName As String) As String
-        Return CStr(InternationalTimes.dtAvailableTimeZones.Rows.Cast(Of DataRow)().First(Function(r) CStr(r("DisplayName")) = displayName)("ValueName"))
-    End Function
-
     Private Shared Function Items(ByVal list As IEnumerable) As String()
         Return list.Cast(Of Object)().Select(Function(i) CStr(i)).ToArray()
     End Function
@@ -35,45 +31,45 @@ Public Class SelectTZTests
     <Fact()> _
     Public Sub NewLocationIsLookedUpAndTheSavedZoneGoesIntoTheRowAndTheMap()
         Dim window = OpenMeeting()
-        Dim berlin As String = TimeZoneInfo.FindSystemTimeZoneById("Europe/Berlin").DisplayName
         Dim listed, log As String() : listed = Nothing : log = Nothing
         Dim all As Integer
-        ChangeAttendees(window, "Anna Weber", Sub(dialog)
-                                                  listed = Items(dialog.lbTimeZones.Items)
-                                                  all = dialog.cbTimeZones.Items.Count
-                                                  Raise(dialog.showLog, "OnClick", EventArgs.Empty)
-                                                  log = If(dialog.statusBox.Visible, dialog.statusBox.Lines, Nothing)
-                                                  dialog.lbTimeZones.SelectedItem = berlin
-                                                  dialog.OK_Button.PerformClick()
-                                              End Sub)
+        ChangeAttendees(window, "Maria Lopez", Sub(dialog)
+                                                   listed = Items(dialog.lbTimeZones.Items)
+                                                   all = dialog.cbTimeZones.Items.Count
+                                                   Raise(dialog.showLog, "OnClick", EventArgs.Empty)
+                                                   log = If(dialog.statusBox.Visible, dialog.statusBox.Lines, Nothing)
+                                                   ' Under Mono some 25 zones share the abbreviation "-03".
+                                                   dialog.lbTimeZones.SelectedItem = "America/Sao_Paulo"
+                                                   dialog.OK_Button.PerformClick()
+                                               End Sub)
 
-        Dim oneHourEast = InternationalTimes.dtAvailableTimeZones.Rows.Cast(Of DataRow)().Where(Function(r) CStr(r("offset")) = "1").Select(Function(r) CStr(r("DisplayName")))
-        Assert.Equal(oneHourEast, listed)
+        Dim threeHoursWest = InternationalTimes.dtAvailableTimeZones.Rows.Cast(Of DataRow)().Where(Function(r) CStr(r("offset")) = "-3").Select(Function(r) CStr(r("ValueName")))
+        Assert.Equal(threeHoursWest, listed)
         Assert.Equal(InternationalTimes.dtAvailableTimeZones.Rows.Count, all)
-        Assert.Contains(log, Function(l) l.EndsWith(" : http://maps.google.com/maps/geo?q=Berlin,Berlin,Germany&output=xml&key=YOUR_GOOGLE_MAPS_API_KEY"))
-        Assert.Contains(log, Function(l) l.Contains("<coordinates>13.405,52.52,0</coordinates>"))
-        Assert.Contains(log, Function(l) l.EndsWith(" : http://www.earthtools.org/timezone/52.52/13.405"))
-        Assert.Contains(log, Function(l) l.EndsWith(" : <timezone><offset>1</offset></timezone>"))
-        Assert.Equal(FirstZoneNamed(berlin), Grid(window).Rows(0).Cells("dgvTimeZone").Value)
-        Assert.Equal("Berlin, Berlin, Germany", InternationalTimes.GetLocationsTimeZones().Tables("TZMap").Rows(0)("Location"))
-        Assert.Equal(FirstZoneNamed(berlin), InternationalTimes.GetLocationsTimeZones().Tables("TZMap").Rows(0)("TimeZone"))
+        Assert.Contains(log, Function(l) l.EndsWith(" : http://maps.google.com/maps/geo?q=Sao Paulo,SP,Brazil&output=xml&key=YOUR_GOOGLE_MAPS_API_KEY"))
+        Assert.Contains(log, Function(l) l.Contains("<coordinates>-46.6333,-23.5505,0</coordinates>"))
+        Assert.Contains(log, Function(l) l.EndsWith(" : http://www.earthtools.org/timezone/-23.5505/-46.6333"))
+        Assert.Contains(log, Function(l) l.EndsWith(" : <timezone><offset>-3</offset></timezone>"))
+        Grid(window).EndEdit()
+        Assert.Equal("Sao Paulo, SP, Brazil | 12/16/2026 | 11:00 | 12/16/2026 | 12:30 | America/Sao_Paulo", Cells(Grid(window).Rows(0)))
+        Assert.Equal({"Sao Paulo, SP, Brazil", "America/Sao_Paulo"}, InternationalTimes.GetLocationsTimeZones().Tables("TZMap").Rows(0).ItemArray)
     End Sub
 
     <Fact()> _
     Public Sub PlaceNotFoundOffersAllZonesWhenShowingAsksToo()
         ShowInternationalTimes.My.MySettings.Default.SuggestTZReading = True
-        Dim tokyo As String = TimeZoneInfo.FindSystemTimeZoneById("Asia/Tokyo").DisplayName
         Dim listed As String() = Nothing
         WhenShown(Of SelectTZ)(Sub(dialog)
                                    listed = Items(dialog.lbTimeZones.Items)
                                    Assert.Equal(InternationalTimes.dtAvailableTimeZones.Rows.Count, dialog.cbTimeZones.Items.Count)
-                                   dialog.cbTimeZones.SelectedItem = tokyo
+                                   ' America/Adak shares its abbreviation "HST".
+                                   dialog.cbTimeZones.SelectedItem = "Pacific/Honolulu"
                                    dialog.OK_Button.PerformClick()
                                End Sub, Function(dialog) dialog.Text <> "Getting Time Zones")
         Dim window = OpenMeeting("Required: Zed Ward")
 
         Assert.Equal({"Location could not be found.", "Select time zone from drop down list below."}, listed)
-        Assert.Equal(FirstZoneNamed(tokyo), Grid(window).Rows(0).Cells("dgvTimeZone").Value)
+        Assert.Equal("Pacific/Honolulu", Grid(window).Rows(0).Cells("dgvTimeZone").Value)
     End Sub
 
     <Fact()> _
@@ -89,7 +85,7 @@ Public Class SelectTZTests
 
         Assert.Contains(log, Function(l) l.EndsWith(" : Trying next time zone webservice."))
         Assert.Contains(log, Function(l) l.EndsWith(" : <geonames><timezone><gmtOffset>9</gmtOffset></timezone></geonames>"))
-        Assert.Contains(TimeZoneInfo.FindSystemTimeZoneById("Asia/Tokyo").DisplayName, listed)
+        Assert.Contains("Asia/Tokyo", listed)
         Assert.Equal("Tokyo, Tokyo, Japan |  |  |  |  | ", Cells(Grid(window).Rows(0)))
         Assert.Empty(InternationalTimes.GetLocationsTimeZones().Tables("TZMap").Rows)
     End Sub

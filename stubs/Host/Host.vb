@@ -77,11 +77,14 @@ Public Class InspectorWindow
         Controls.Add(Pages)
         AddHandler StartPicker.ValueChanged, Sub() file.Appointment.Start = StartPicker.Value
         AddHandler EndPicker.ValueChanged, Sub() file.Appointment.End = EndPicker.Value
+        ' Outlook raises PropertyChange only when a value changes, not each time a box loses focus.
         AddHandler RequiredBox.Validated, Sub()
+                                              If RequiredBox.Text = file.Appointment.RequiredAttendees Then Return
                                               file.ResolveRecipients(RequiredBox.Text, OptionalBox.Text)
                                               file.Appointment.RequiredAttendees = RequiredBox.Text
                                           End Sub
         AddHandler OptionalBox.Validated, Sub()
+                                              If OptionalBox.Text = file.Appointment.OptionalAttendees Then Return
                                               file.ResolveRecipients(RequiredBox.Text, OptionalBox.Text)
                                               file.Appointment.OptionalAttendees = OptionalBox.Text
                                           End Sub
