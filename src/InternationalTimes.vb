@@ -201,9 +201,10 @@ Partial Public Class InternationalTimes
 
             'now insert the sorted timezones in the combobox
             Dim z As TimeZoneInfo
+            ' Mono's DisplayName is an abbreviation that many zones share; there the Id names the zone.
+            Dim namedById As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
             For Each z In sTzList
-                ' Mono's DisplayName is an abbreviation that many zones share; there the Id names the zone.
-                TZRow(0) = If(Type.GetType("Mono.Runtime") Is Nothing, z.DisplayName, z.Id)
+                TZRow(0) = If(namedById, z.Id, z.DisplayName)
                 TZRow(1) = z.Id
                 ' Only whole hours of the standard offset are kept, and daylight saving is
                 ' ignored: +05:30 is stored as 5 and -03:30 as -3.
