@@ -171,6 +171,8 @@ Partial Public Class InternationalTimes
             'Eliminate the border on the headers 
             dgvTimes.ColumnHeadersBorderStyle = System.Windows.Forms.DataGridViewHeaderBorderStyle.None
             dgvTimes.ColumnHeadersHeight = 10
+            ' Mono applies that height even in AutoSize mode: fit the header row to its text again.
+            dgvTimes.AutoResizeColumnHeadersHeight()
 
             ' The header BackColor from the theme takes effect only with visual header styles
             ' turned off.
@@ -428,6 +430,8 @@ Partial Public Class InternationalTimes
 
                 End If
             Next
+            ' Mono repaints no header cell when its text changes.
+            dgvTimes.Invalidate()
 
         Catch ex As System.Exception
             ShowError(ex.Message, ex.StackTrace)

@@ -22,6 +22,8 @@ Public Class InternationalTimesTests
         Assert.Equal("Tokyo, Tokyo, Japan | 12/16/2026 | 23:00 | 12/17/2026 | 00:30 | Asia/Tokyo", Cells(times.Rows(0)))
         Assert.Equal("09:00", times.Columns("dgvStartTime").HeaderText)
         Assert.Equal("10:30", times.Columns("dgvEndTime").HeaderText)
+        ' The header row is high enough for its text to show.
+        Assert.InRange(times.ColumnHeadersHeight, times.ColumnHeadersDefaultCellStyle.Font.Height, 100)
     End Sub
 
     <Fact()> _
@@ -113,12 +115,17 @@ Public Class InternationalTimesTests
         Dim window = OpenMeeting("Required: Anna Weber", "Exchange: Anna Weber | Berlin | Berlin | Germany",
                                  "Exchange: Kenji Sato | Tokyo | Tokyo | Japan")
 
+        Dim times As DataGridView = Grid(window)
+        ' The start time's header is repainted when the times change.
+        Dim header = times.GetCellDisplayRectangle(times.Columns("dgvStartTime").Index, -1, False)
+        Dim headerRepainted As Boolean = False
+        AddHandler times.Invalidated, Sub(sender, e) headerRepainted = headerRepainted Or e.InvalidRect.Contains(header)
         window.StartPicker.Value = New Date(2026, 12, 16, 11, 0, 0)
         window.EndPicker.Value = New Date(2026, 12, 16, 12, 0, 0)
+        Assert.True(headerRepainted)
         window.RequiredBox.Text = "Anna Weber; Kenji Sato"
         Raise(window.RequiredBox, "OnValidated", EventArgs.Empty)
 
-        Dim times As DataGridView = Grid(window)
         Assert.Equal("11:00", times.Columns("dgvStartTime").HeaderText)
         Assert.Equal("12:00", times.Columns("dgvEndTime").HeaderText)
         Assert.Equal("Berlin, Berlin, Germany | 12/16/2026 | 17:00 | 12/16/2026 | 18:00 | Europe/Berlin", Cells(times.Rows(0)))
