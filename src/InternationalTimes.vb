@@ -768,12 +768,12 @@ Partial Public Class InternationalTimes
 
                     'v1.9.6
                     My.Computer.Registry.GetValue(sLocTZKey, CStr(pointer), "")
-                    Dim s As String = sLocTZKey & "\" & CStr(pointer)
+                    Dim s As String = "Software\CydeRio\Locations"
 
-                    Using regKey As RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(s)
+                    Using regKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(s, True)
 
                         ' Delete Registry Entries From gZoneMap
-                        regKey.DeleteSubKey(s)
+                        regKey.DeleteValue(CStr(pointer))
                     End Using
                 Catch ex As System.Exception
                     'This is a non-error indicating that we are at the first unused number 

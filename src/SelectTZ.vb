@@ -107,7 +107,7 @@ Public Class SelectTZ
         Dim xmlnsManager As Xml.XmlNamespaceManager
         Try
 
-            theUrl = String.Format("http://maps.google.com/maps/geo?q={0}&output=xml&key={1}", city & "," & state & "," & country, "YOUR_GOOGLE_MAPS_API_KEY")
+            theUrl = String.Format("http://maps.google.com/maps/geo?q={0}&output=xml&key={1}", Uri.EscapeDataString(city & "," & state & "," & country), "YOUR_GOOGLE_MAPS_API_KEY")
             LogToStatusLog(theUrl)
 
             ' Get the latitude/Longitude based on the city state and country.

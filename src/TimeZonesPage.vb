@@ -50,7 +50,7 @@ Partial Public Class TimeZonesPage
         Next
 
         Dim rowVals(dgvTZMatrix.Columns.Count * 2) As String
-        Dim startTime As Date = cApp.Start
+        Dim startTime As Date = currentApppointment.Start
         ' Every row starts from 7:00 on the appointment's start day and adds one hour per row, so
         ' 24 rows run from 7:00 to 6:00 the next morning.
         Dim currentDateTime As New Date(startTime.Year, startTime.Month, startTime.Day, 7, 0, 0)
@@ -139,15 +139,15 @@ Partial Public Class TimeZonesPage
 
     Public Sub AddAppointmentTimeZoneColumns()
         Dim returnVal As Integer
-        ' The page reads the location list from the form regions of the active inspector, so that
+        ' The page reads the location list from the form regions of its own inspector, so that
         ' inspector must also carry the InternationalTimes region.
-        Dim aForm As WindowFormRegionCollection = Globals.FormRegions(Globals.ThisAddIn.Application.ActiveInspector())
+        Dim aForm As WindowFormRegionCollection = Globals.FormRegions(Me.OutlookFormRegion.Inspector)
 
         'Prepare Column for Appointment TimeZone
         dgvTZMatrix.Columns.Clear()
         ' The first pair is always the appointment's own start time zone, ahead of the user's
         ' locations.
-        returnVal = dgvTZMatrix.Columns.Add(cApp.StartTimeZone.ID, cApp.StartTimeZone.Name)
+        returnVal = dgvTZMatrix.Columns.Add(currentApppointment.StartTimeZone.ID, currentApppointment.StartTimeZone.Name)
         dgvTZMatrix.Columns(returnVal).Tag = 2
         returnVal = dgvTZMatrix.Columns.Add("", "")
         dgvTZMatrix.Columns(returnVal).Tag = 1
@@ -233,18 +233,23 @@ Partial Public Class TimeZonesPage
                 ' previous one.
                 rect.X -= 1
                 rect.Width += (width_for_more_than_1 + 1)
-                e.Graphics.FillRectangle(New SolidBrush(dgvTZMatrix.ColumnHeadersDefaultCellStyle.BackColor), rect)
+                Dim backBrush As New SolidBrush(dgvTZMatrix.ColumnHeadersDefaultCellStyle.BackColor)
+                e.Graphics.FillRectangle(backBrush, rect)
+                backBrush.Dispose()
                 DrawBorder(e.Graphics, rect, System.Windows.Forms.BorderStyle.Fixed3D, False)
 
                 ' draw header text manually.
                 Dim sf As New StringFormat
+                Dim textBrush As New SolidBrush(dgvTZMatrix.ColumnHeadersDefaultCellStyle.ForeColor)
                 sf.Alignment = StringAlignment.Center
                 sf.LineAlignment = StringAlignment.Center
                 e.Graphics.DrawString(dgvTZMatrix.Columns(e.ColumnIndex).HeaderText, _
                                     dgvTZMatrix.ColumnHeadersDefaultCellStyle.Font, _
-                                    New SolidBrush(dgvTZMatrix.ColumnHeadersDefaultCellStyle.ForeColor), _
+                                    textBrush, _
                                     rect, _
                                     sf)
+                textBrush.Dispose()
+                sf.Dispose()
 
                 e.Handled = True
             ElseIf dgvTZMatrix.Columns(e.ColumnIndex).Tag < 0 Then
@@ -280,21 +285,25 @@ Partial Public Class TimeZonesPage
                 borderPen = New Pen(cols(0))
                 gr.DrawLine(borderPen, rect.X, rect.Y + rect.Height - 1, rect.X, rect.Y)
                 gr.DrawLine(borderPen, rect.X, rect.Y, rect.X + rect.Width - 1, rect.Y)
+                borderPen.Dispose()
 
                 ' Inner left and top edges.
                 borderPen = New Pen(cols(1))
                 gr.DrawLine(borderPen, rect.X + 1, rect.Y + rect.Height - 2, rect.X + 1, rect.Y + 1)
                 gr.DrawLine(borderPen, rect.X + 1, rect.Y + 1, rect.X + rect.Width - 2, rect.Y + 1)
+                borderPen.Dispose()
 
                 ' Outer bottom and right edges.
                 borderPen = New Pen(cols(2))
                 gr.DrawLine(borderPen, rect.X, rect.Y + rect.Height - 1, rect.X + rect.Width - 1, rect.Y + rect.Height - 1)
                 gr.DrawLine(borderPen, rect.X + rect.Width - 1, rect.Y + rect.Height - 1, rect.X + rect.Width - 1, rect.Y)
+                borderPen.Dispose()
 
                 ' Inner bottom and right edges.
                 borderPen = New Pen(cols(3))
                 gr.DrawLine(borderPen, rect.X + 1, rect.Y + rect.Height - 2, rect.X + rect.Width - 2, rect.Y + rect.Height - 2)
                 gr.DrawLine(borderPen, rect.X + rect.Width - 2, rect.Y + rect.Height - 2, rect.X + rect.Width - 2, rect.Y + 1)
+                borderPen.Dispose()
         End Select
     End Sub
 

@@ -36,6 +36,14 @@ Public Class MatrixTests
         Assert.Equal({"Thu", "06 AM", "Thu", "noon", "Thu", "08 PM"}, CellValues(hours.Rows(23)))
         Raise(hours, "OnCellMouseEnter", New DataGridViewCellEventArgs(2, 4))
         Assert.Equal({4}, hours.SelectedRows.Cast(Of DataGridViewRow)().Select(Function(r) r.Index))
+
+        ' A later appointment, open and active, leaves this page its own start day and rows.
+        Open("Start: 2026-07-02 14:00", "End: 2026-07-02 15:00")
+        window.Pages.SelectedIndex = 0
+        window.Pages.SelectedIndex = 1
+        Application.DoEvents()
+        Assert.Equal({"America/New_York", "", "Europe/Berlin", "", "Asia/Tokyo", ""}, hours.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.Name))
+        Assert.Equal({"Wed", "07 AM", "Wed", "01 PM", "Wed", "09 PM"}, CellValues(hours.Rows(0)))
     End Sub
 
     <Fact()> _

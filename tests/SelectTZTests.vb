@@ -46,7 +46,7 @@ Public Class SelectTZTests
         Dim threeHoursWest = InternationalTimes.dtAvailableTimeZones.Rows.Cast(Of DataRow)().Where(Function(r) CStr(r("offset")) = "-3").Select(Function(r) CStr(r("ValueName")))
         Assert.Equal(threeHoursWest, listed)
         Assert.Equal(InternationalTimes.dtAvailableTimeZones.Rows.Count, all)
-        Assert.Contains(log, Function(l) l.EndsWith(" : http://maps.google.com/maps/geo?q=Sao Paulo,SP,Brazil&output=xml&key=YOUR_GOOGLE_MAPS_API_KEY"))
+        Assert.Contains(log, Function(l) l.EndsWith(" : http://maps.google.com/maps/geo?q=Sao%20Paulo%2CSP%2CBrazil&output=xml&key=YOUR_GOOGLE_MAPS_API_KEY"))
         Assert.Contains(log, Function(l) l.Contains("<coordinates>-46.6333,-23.5505,0</coordinates>"))
         Assert.Contains(log, Function(l) l.EndsWith(" : http://www.earthtools.org/timezone/-23.5505/-46.6333"))
         Assert.Contains(log, Function(l) l.EndsWith(" : <timezone><offset>-3</offset></timezone>"))
