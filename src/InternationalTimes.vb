@@ -76,16 +76,16 @@ Partial Public Class InternationalTimes
             Select Case theme
                 Case 1
                     InternationalTimes._ThemeHeaderCellBackgroundColor = Drawing.Color.FromArgb(231, 239, 255)
-                    InternationalTimes._ThemePageBackgroudColor = Drawing.Color.FromArgb(231, 239, 255)
+                    InternationalTimes._ThemePageBackgroundColor = Drawing.Color.FromArgb(231, 239, 255)
                 Case 2
                     InternationalTimes._ThemeHeaderCellBackgroundColor = Drawing.Color.FromArgb(247, 243, 247)
-                    InternationalTimes._ThemePageBackgroudColor = Drawing.Color.FromArgb(206, 211, 222)
+                    InternationalTimes._ThemePageBackgroundColor = Drawing.Color.FromArgb(206, 211, 222)
                 Case 3
                     InternationalTimes._ThemeHeaderCellBackgroundColor = Drawing.Color.FromArgb(156, 154, 156)
-                    InternationalTimes._ThemePageBackgroudColor = Drawing.Color.FromArgb(239, 235, 239)
+                    InternationalTimes._ThemePageBackgroundColor = Drawing.Color.FromArgb(239, 235, 239)
                 Case Else
                     InternationalTimes._ThemeHeaderCellBackgroundColor = Drawing.Color.FromArgb(231, 239, 255)
-                    InternationalTimes._ThemePageBackgroudColor = Drawing.Color.FromArgb(231, 239, 255)
+                    InternationalTimes._ThemePageBackgroundColor = Drawing.Color.FromArgb(231, 239, 255)
             End Select
 
             'load the location to timezone map saved in the registry
@@ -107,7 +107,7 @@ Partial Public Class InternationalTimes
 
 #End Region
 
-    Friend WithEvents currentApppointment As AppointmentItem
+    Friend WithEvents currentAppointment As AppointmentItem
 #Region "Declarations"
     Private Shared WithEvents cApp As AppointmentItem
 
@@ -146,7 +146,7 @@ Partial Public Class InternationalTimes
     'Display properities for Office Themes
     Private _Cell As DataGridViewCell
     Public Shared _ThemeHeaderCellBackgroundColor As Drawing.Color
-    Public Shared _ThemePageBackgroudColor As Drawing.Color
+    Public Shared _ThemePageBackgroundColor As Drawing.Color
 
 #End Region
 
@@ -156,14 +156,14 @@ Partial Public Class InternationalTimes
         'v1.8.1 made appointmentItem nullable
         'v2.0.1 completed the error handling project rework of the display 
         Try
-            currentApppointment = cApp
+            currentAppointment = cApp
 
             'v1.5.0 set warning off initially
             tbStatus.Visible = False
 
             'v1.1.0 set the timezone tooltips to be the current timezone
-            dgvTimes.Columns("dgvStartTime").HeaderText = currentApppointment.Start.ToString(System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortTimePattern)
-            dgvTimes.Columns("dgvEndTime").HeaderText = currentApppointment.End.ToString(System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortTimePattern)
+            dgvTimes.Columns("dgvStartTime").HeaderText = currentAppointment.Start.ToString(System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortTimePattern)
+            dgvTimes.Columns("dgvEndTime").HeaderText = currentAppointment.End.ToString(System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortTimePattern)
 
             'Theming code adjustments from http://msdn.microsoft.com/en-us/magazine/cc163725.aspx
             dgvTimes.ColumnHeadersDefaultCellStyle.BackColor = _ThemeHeaderCellBackgroundColor
@@ -315,13 +315,13 @@ Partial Public Class InternationalTimes
                     ' 09:00 local at UTC-05:00 becomes 15:00 in a UTC+01:00 zone. The date
                     ' column follows the converted value, so a late evening start can show the
                     ' next day.
-                    Dim d As DateTime = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(currentApppointment.Start, s)
+                    Dim d As DateTime = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(currentAppointment.Start, s)
                     dgvTimes.Rows(e.RowIndex).Cells("dgvStartTime").Value = d.ToString(DateTimeFormatInfo.CurrentInfo.ShortTimePattern)
 
                     'v2.0.1
                     dgvTimes.Rows(e.RowIndex).Cells("dgvStartDate").Value = d.Date.ToString(DateTimeFormatInfo.CurrentInfo.ShortDatePattern)
 
-                    d = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(currentApppointment.End, dgvTimes.Rows(e.RowIndex).Cells("dgvTimeZone").Value)
+                    d = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(currentAppointment.End, dgvTimes.Rows(e.RowIndex).Cells("dgvTimeZone").Value)
                     'v2.0.1
                     dgvTimes.Rows(e.RowIndex).Cells("dgvEndDate").Value = d.Date.ToString(DateTimeFormatInfo.CurrentInfo.ShortDatePattern)
                     dgvTimes.Rows(e.RowIndex).Cells("dgvEndTime").Value = d.ToString(DateTimeFormatInfo.CurrentInfo.ShortTimePattern)
@@ -372,7 +372,7 @@ Partial Public Class InternationalTimes
         'Do not show the string, just set it to the first one in the sorted list 
     End Sub
 
-    Private Sub currentAppointment_PropertyChange(ByVal Name As String) Handles currentApppointment.PropertyChange
+    Private Sub currentAppointment_PropertyChange(ByVal Name As String) Handles currentAppointment.PropertyChange
         'v1.5.4 Refreshes the form region when a attendee or recipient has changed
         'v1.9.1 complete rewrite to set the timezones in the list with each change to the attendees and to reset the
         ' combobox each time a start or end time changes.
@@ -412,18 +412,18 @@ Partial Public Class InternationalTimes
 
                 If s <> "" Then
                     'v21.4 set the column header labels to the new start or stop time
-                    dgvTimes.Columns("dgvStartTime").HeaderText = currentApppointment.Start.ToString(DateTimeFormatInfo.CurrentInfo.ShortTimePattern)
-                    dgvTimes.Columns("dgvEndTime").HeaderText = currentApppointment.End.ToString(DateTimeFormatInfo.CurrentInfo.ShortTimePattern)
+                    dgvTimes.Columns("dgvStartTime").HeaderText = currentAppointment.Start.ToString(DateTimeFormatInfo.CurrentInfo.ShortTimePattern)
+                    dgvTimes.Columns("dgvEndTime").HeaderText = currentAppointment.End.ToString(DateTimeFormatInfo.CurrentInfo.ShortTimePattern)
 
                     'v2.1.0
-                    Dim d As DateTimeOffset = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(currentApppointment.Start, s)
+                    Dim d As DateTimeOffset = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(currentAppointment.Start, s)
 
                     dgvTimes.Rows(i).Cells("dgvStartTime").Value = d.ToString(DateTimeFormatInfo.CurrentInfo.ShortTimePattern)
 
                     'v2.0.1
                     dgvTimes.Rows(i).Cells("dgvStartDate").Value = d.Date.ToString(DateTimeFormatInfo.CurrentInfo.ShortDatePattern)
 
-                    d = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(currentApppointment.End, s)
+                    d = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(currentAppointment.End, s)
 
                     dgvTimes.Rows(i).Cells("dgvEndDate").Value = d.Date.ToString(DateTimeFormatInfo.CurrentInfo.ShortDatePattern)
                     dgvTimes.Rows(i).Cells("dgvEndTime").Value = d.ToString(DateTimeFormatInfo.CurrentInfo.ShortTimePattern)
@@ -526,11 +526,11 @@ Partial Public Class InternationalTimes
 
                 'v1.9.9
                 Try
-                    d = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(currentApppointment.Start, sTZ)
+                    d = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(currentAppointment.Start, sTZ)
 
                     s(1) = CType(d.Date.ToString(DateTimeFormatInfo.CurrentInfo.ShortDatePattern), String)
                     s(2) = CType(d.ToString(DateTimeFormatInfo.CurrentInfo.ShortTimePattern), String)
-                    d = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(currentApppointment.End, sTZ)
+                    d = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(currentAppointment.End, sTZ)
                     s(3) = CType(d.Date.ToString(DateTimeFormatInfo.CurrentInfo.ShortDatePattern), String)
                     s(4) = CType(d.ToString(DateTimeFormatInfo.CurrentInfo.ShortTimePattern), String)
 
@@ -571,7 +571,7 @@ Partial Public Class InternationalTimes
                                                            attendeeLocation.city, _
                                                            attendeeLocation.state, _
                                                            attendeeLocation.country, _
-                                                           currentApppointment.Application)
+                                                           currentAppointment.Application)
 
                             If newTz <> "" Then
                                 'set its value
@@ -620,7 +620,7 @@ Partial Public Class InternationalTimes
         'v1.3.4 I moved the tests for resolved and address into displaylocation to warn the user about attendees missing locations
 
         Try
-            For Each attendee In currentApppointment.Recipients
+            For Each attendee In currentAppointment.Recipients
                 Dim currentLocation As Location
 
                 ' Unresolved recipients are skipped without a warning. Resolved ones with no

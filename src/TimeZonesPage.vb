@@ -4,7 +4,7 @@ Imports Microsoft.Office.Interop
 Partial Public Class TimeZonesPage
     Private Shared WithEvents cApp As Outlook.AppointmentItem
 
-    Friend WithEvents currentApppointment As Outlook.AppointmentItem
+    Friend WithEvents currentAppointment As Outlook.AppointmentItem
 
     Public Sub New(ByVal formRegion As Outlook.FormRegion)
         MyBase.New(formRegion)
@@ -14,7 +14,7 @@ Partial Public Class TimeZonesPage
     Private Sub TimeZonesPage_FormRegionShowing(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.FormRegionShowing
         ' cApp is shared and is set by the factory when a region initializes, so it holds the most
         ' recently initialized appointment.
-        currentApppointment = cApp
+        currentAppointment = cApp
 
         dgvTZMatrix.Enabled = True
         dgvTZMatrix.CurrentCell = Nothing
@@ -50,7 +50,7 @@ Partial Public Class TimeZonesPage
         Next
 
         Dim rowVals(dgvTZMatrix.Columns.Count * 2) As String
-        Dim startTime As Date = currentApppointment.Start
+        Dim startTime As Date = currentAppointment.Start
         ' Every row starts from 7:00 on the appointment's start day and adds one hour per row, so
         ' 24 rows run from 7:00 to 6:00 the next morning.
         Dim currentDateTime As New Date(startTime.Year, startTime.Month, startTime.Day, 7, 0, 0)
@@ -147,7 +147,7 @@ Partial Public Class TimeZonesPage
         dgvTZMatrix.Columns.Clear()
         ' The first pair is always the appointment's own start time zone, ahead of the user's
         ' locations.
-        returnVal = dgvTZMatrix.Columns.Add(currentApppointment.StartTimeZone.ID, currentApppointment.StartTimeZone.Name)
+        returnVal = dgvTZMatrix.Columns.Add(currentAppointment.StartTimeZone.ID, currentAppointment.StartTimeZone.Name)
         dgvTZMatrix.Columns(returnVal).Tag = 2
         returnVal = dgvTZMatrix.Columns.Add("", "")
         dgvTZMatrix.Columns(returnVal).Tag = 1
@@ -155,7 +155,7 @@ Partial Public Class TimeZonesPage
         With aForm.InternationalTimes.dgvTimes
 
             dgvTZMatrix.ColumnHeadersDefaultCellStyle.BackColor = InternationalTimes._ThemeHeaderCellBackgroundColor
-            dgvTZMatrix.BackgroundColor = InternationalTimes._ThemePageBackgroudColor
+            dgvTZMatrix.BackgroundColor = InternationalTimes._ThemePageBackgroundColor
 
 
             Dim rowVals(.Rows.Count) As String
