@@ -216,18 +216,18 @@ Partial Public Class InternationalTimes
 
             'v1.9.6
             'set the timezone column to be selectable on cell click
-            Dim tzcell = CType(dgvTimes.Columns.Item("dgvTimeZone"), DataGridViewComboBoxColumn)
+            Dim tzColumn = CType(dgvTimes.Columns.Item("dgvTimeZone"), DataGridViewComboBoxColumn)
             ' The Shared table is rebuilt on every showing and bound as the zone column's
             ' list. Cell values must be zone Ids present in it, or the grid raises DataError.
-            tzcell.DataSource = dtAvailableTimeZones
+            tzColumn.DataSource = dtAvailableTimeZones
 
             'set the name to be shown in combobox (the displayed value is the textvalue) It only affects what shows up in the combobox when its open
 
             'v1.9.0
-            tzcell.DisplayMember = "DisplayName"
+            tzColumn.DisplayMember = "DisplayName"
 
             'v1.9.0
-            tzcell.ValueMember = "ValueName"
+            tzColumn.ValueMember = "ValueName"
 
             'v1.3.4 eliminated dupli codeDisplayTimeZones()
             DisplayTimeZones(My.Settings.SuggestTZReading)
@@ -246,9 +246,9 @@ Partial Public Class InternationalTimes
                                       ByVal rightZone As TimeZoneInfo) As Integer
         'v1.4.2 if the left object is to be ahead (before) the right, them return negative
         'Compare offsets first, and if the same, then use the names as the tie breaker
-        Dim z As Integer = leftZone.BaseUtcOffset.CompareTo(rightZone.BaseUtcOffset)
-        If z = 0 Then z = String.CompareOrdinal(leftZone.DisplayName, rightZone.DisplayName)
-        Return z
+        Dim order As Integer = leftZone.BaseUtcOffset.CompareTo(rightZone.BaseUtcOffset)
+        If order = 0 Then order = String.CompareOrdinal(leftZone.DisplayName, rightZone.DisplayName)
+        Return order
     End Function
 
     Private Sub InternationalTimes_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
@@ -653,24 +653,23 @@ Partial Public Class InternationalTimes
 
         'v1.4.8 replaced the map array with the tzmap dataset "TZMap"
 
-        Dim datavR As DataRow
-        Dim GMT As String = ""
+        Dim dvr As DataRow
 
         'v1.4.8 added dsTZMap
 
-        For Each datavR In dsTZMap.Tables("TZMap").Rows
-            If Not datavR.IsNull("Location") Then
+        For Each dvr In dsTZMap.Tables("TZMap").Rows
+            If Not dvr.IsNull("Location") Then
 
-                If datavR("Location") = CityState Then
+                If dvr("Location") = CityState Then
                     ' A row with a null TimeZone returns "" here, which callers treat the same
                     ' as an unknown location.
-                    Return datavR("TimeZone").ToString()
+                    Return dvr("TimeZone").ToString()
                 End If
             End If
 
         Next
 
-        Return GMT
+        Return ""
 
     End Function
 
@@ -910,30 +909,30 @@ Partial Public Class InternationalTimes
     Private Sub dgvTimes_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles dgvTimes.EditingControlShowing
         'See this site - http://support.microsoft.com/kb/820540
 
-        Dim GMT As System.Windows.Forms.ComboBox = Nothing
+        Dim combo As System.Windows.Forms.ComboBox = Nothing
 
         Try
-            ' Other columns use a text editing control, so the cast fails here and leaves GMT
+            ' Other columns use a text editing control, so the cast fails here and leaves combo
             ' as Nothing; only the time zone combo box gets the handler.
-            GMT = CType(e.Control, System.Windows.Forms.ComboBox)
+            combo = CType(e.Control, System.Windows.Forms.ComboBox)
         Catch ex As System.Exception
             'v1.9.9
             Debug.Print(ex.Message)
         End Try
 
-        If Not GMT Is Nothing Then
+        If Not combo Is Nothing Then
             ' First remove the handler, just in case the control is re-used 
             ' Then to be safe add the handler
             ' Note: It is safe to try to remove a handle even if the handler is not currently attached 
 
-            RemoveHandler GMT.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
+            RemoveHandler combo.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
             ' Mono gives each edit a new combo, bound to the zone list's one position that the
             ' combos of earlier edits still follow and write into the current cell; a binding
             ' context of its own keeps this combo apart.
-            GMT.BindingContext = New BindingContext()
+            combo.BindingContext = New BindingContext()
             ' Mono's combo cell leaves the first zone selected; start from the cell's own zone.
-            GMT.SelectedValue = dgvTimes.CurrentCell.Value
-            AddHandler GMT.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
+            combo.SelectedValue = dgvTimes.CurrentCell.Value
+            AddHandler combo.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
 
         End If
 

@@ -46,16 +46,16 @@ Public Class Location
     Public Function GetAttendeeContactInfo(ByVal attendee As Outlook.Recipient) As Outlook.ContactItem
         Dim contact As Outlook.ContactItem = Nothing
         Dim found As Boolean = False
-        Dim contactItem As Outlook.Folder
+        Dim contactsFolder As Outlook.Folder
         Dim mapi As Outlook.NameSpace = attendee.Application.GetNamespace("MAPI")
-        contactItem = mapi.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderContacts)
+        contactsFolder = mapi.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderContacts)
 
         ' Outlook item collections are indexed from 1.
-        For i As Integer = 1 To contactItem.Items.Count
+        For i As Integer = 1 To contactsFolder.Items.Count
             Try
                 ' An item that is not a contact fails this assignment and is skipped by the
                 ' catch below.
-                contact = contactItem.Items(i)
+                contact = contactsFolder.Items(i)
 
                 Debug.Print(i & " *************************")
                 Debug.Print(attendee.AddressEntry.Name & ": " & contact.FullName)

@@ -102,8 +102,8 @@ Public Class SelectTZ
 
         Dim xmlDoc As New Xml.XmlDocument
 
-        Dim lat As String
-        lat = ""
+        Dim latLon As String
+        latLon = ""
         Dim xmlnsManager As Xml.XmlNamespaceManager
         Try
 
@@ -135,7 +135,7 @@ Public Class SelectTZ
             Try
                 ' with the namespace
                 lat_lon = xmlDoc.SelectSingleNode("//a:coordinates", xmlnsManager)
-                lat = lat_lon.InnerXml
+                latLon = lat_lon.InnerXml
                 LogToStatusLog(lat_lon.InnerXml)
             Catch ex As Exception
                 LogToStatusLog(ex.Message)
@@ -146,7 +146,7 @@ Public Class SelectTZ
             LogToStatusLog(ex.Message & vbCrLf & ex.StackTrace)
         End Try
 
-        Return lat
+        Return latLon
 
     End Function
 

@@ -138,21 +138,21 @@ Partial Public Class TimeZonesPage
     End Sub
 
     Public Sub AddAppointmentTimeZoneColumns()
-        Dim returnVal As Integer
+        Dim columnIndex As Integer
         ' The page reads the location list from the form regions of its own inspector, so that
         ' inspector must also carry the InternationalTimes region.
-        Dim aForm As WindowFormRegionCollection = Globals.FormRegions(Me.OutlookFormRegion.Inspector)
+        Dim regions As WindowFormRegionCollection = Globals.FormRegions(Me.OutlookFormRegion.Inspector)
 
         'Prepare Column for Appointment TimeZone
         dgvTZMatrix.Columns.Clear()
         ' The first pair is always the appointment's own start time zone, ahead of the user's
         ' locations.
-        returnVal = dgvTZMatrix.Columns.Add(currentAppointment.StartTimeZone.ID, currentAppointment.StartTimeZone.Name)
-        dgvTZMatrix.Columns(returnVal).Tag = 2
-        returnVal = dgvTZMatrix.Columns.Add("", "")
-        dgvTZMatrix.Columns(returnVal).Tag = 1
+        columnIndex = dgvTZMatrix.Columns.Add(currentAppointment.StartTimeZone.ID, currentAppointment.StartTimeZone.Name)
+        dgvTZMatrix.Columns(columnIndex).Tag = 2
+        columnIndex = dgvTZMatrix.Columns.Add("", "")
+        dgvTZMatrix.Columns(columnIndex).Tag = 1
 
-        With aForm.InternationalTimes.dgvTimes
+        With regions.InternationalTimes.dgvTimes
 
             dgvTZMatrix.ColumnHeadersDefaultCellStyle.BackColor = InternationalTimes._ThemeHeaderCellBackgroundColor
             dgvTZMatrix.BackgroundColor = InternationalTimes._ThemePageBackgroundColor
@@ -166,10 +166,10 @@ Partial Public Class TimeZonesPage
                     ' The other form region on the active inspector must supply cells named
                     ' dgvTimeZone, holding a system zone ID, and dgvLocation, which becomes the
                     ' header.
-                    returnVal = dgvTZMatrix.Columns.Add(.Rows(index).Cells("dgvTimeZone").Value, .Rows(index).Cells("dgvLocation").Value)
-                    dgvTZMatrix.Columns(returnVal).Tag = 2
-                    returnVal = dgvTZMatrix.Columns.Add("", "")
-                    dgvTZMatrix.Columns(returnVal).Tag = 1
+                    columnIndex = dgvTZMatrix.Columns.Add(.Rows(index).Cells("dgvTimeZone").Value, .Rows(index).Cells("dgvLocation").Value)
+                    dgvTZMatrix.Columns(columnIndex).Tag = 2
+                    columnIndex = dgvTZMatrix.Columns.Add("", "")
+                    dgvTZMatrix.Columns(columnIndex).Tag = 1
                 Next
 
             Catch ex As Exception
