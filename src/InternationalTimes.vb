@@ -144,7 +144,6 @@ Partial Public Class InternationalTimes
     Public Shared dtAvailableTimeZones As DataTable
 
     'Display properities for Office Themes
-    Private _Cell As DataGridViewCell
     Public Shared _ThemeHeaderCellBackgroundColor As Drawing.Color
     Public Shared _ThemePageBackgroundColor As Drawing.Color
 
@@ -483,8 +482,8 @@ Partial Public Class InternationalTimes
         LocationDisplayed = False
         Dim i As Integer
         For i = 0 To dgvTimes.Rows.Count - 1
-            ' Column 0 is Location, so attendees with the same location key share one row.
-            If dgvTimes.Rows(i).Cells(0).Value = attendeeLocation.key Then
+            ' Attendees with the same location key share one row.
+            If dgvTimes.Rows(i).Cells("dgvLocation").Value = attendeeLocation.key Then
                 LocationDisplayed = True
                 Exit For
             End If
@@ -528,11 +527,11 @@ Partial Public Class InternationalTimes
                 Try
                     d = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(currentAppointment.Start, sTZ)
 
-                    s(1) = CType(d.Date.ToString(DateTimeFormatInfo.CurrentInfo.ShortDatePattern), String)
-                    s(2) = CType(d.ToString(DateTimeFormatInfo.CurrentInfo.ShortTimePattern), String)
+                    s(1) = d.Date.ToString(DateTimeFormatInfo.CurrentInfo.ShortDatePattern)
+                    s(2) = d.ToString(DateTimeFormatInfo.CurrentInfo.ShortTimePattern)
                     d = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(currentAppointment.End, sTZ)
-                    s(3) = CType(d.Date.ToString(DateTimeFormatInfo.CurrentInfo.ShortDatePattern), String)
-                    s(4) = CType(d.ToString(DateTimeFormatInfo.CurrentInfo.ShortTimePattern), String)
+                    s(3) = d.Date.ToString(DateTimeFormatInfo.CurrentInfo.ShortDatePattern)
+                    s(4) = d.ToString(DateTimeFormatInfo.CurrentInfo.ShortTimePattern)
 
                 Catch ex As System.Exception
                     'This is a not a fatal error, so we just report it and go on
@@ -794,7 +793,6 @@ Partial Public Class InternationalTimes
         Dim ds As New DataSet
         Dim rTable As DataTable
         Dim sValue(1) As String
-        Dim bReadTitles As Boolean = False
         Dim sLocTZKey As String = "HKEY_CURRENT_USER\Software\CydeRio\Locations"
         Dim pointer As Integer = 1 ' pointer is the pointer into the values in the location registry
 
@@ -812,7 +810,6 @@ Partial Public Class InternationalTimes
 
                     ' add this entry to the table 
                     ds.Tables("TZMap").Rows.Add(sValue)
-                    bReadTitles = True  'we have read the values at least once successfully
 
                 Catch ex As System.Exception
                     'The read failed which means the list of keys ended

@@ -83,12 +83,10 @@ Public Class Location
         Dim contact As Outlook.ContactItem
         Dim l As String
         Dim eu As Outlook.ExchangeUser
-        Dim bGotContact As Boolean = False
 
         l = Nothing
         eu = attendee.AddressEntry.GetExchangeUser()
         If Not eu Is Nothing Then
-            bGotContact = False
             Dim propertyAccessor As Outlook.PropertyAccessor
             propertyAccessor = eu.PropertyAccessor
             Try
@@ -113,7 +111,6 @@ Public Class Location
                 _country = contact.BusinessAddressCountry
                 l = contact.BusinessAddressCity & ", " & contact.BusinessAddressState & ", " & contact.BusinessAddressCountry
             End If
-            bGotContact = False
         End If
         _key = l
         ' Comparing with "" is also true for Nothing, so an attendee with no directory entry

@@ -63,8 +63,6 @@ Partial Public Class TimeZonesPage
         Try
             For i As Integer = 1 To 24
 
-                Dim rows = dgvTZMatrix.Rows
-
                 For j As Integer = 0 To dgvTZMatrix.Columns.Count - 1
 
                     localCurrentDateTime = currentDateTime
@@ -106,7 +104,7 @@ Partial Public Class TimeZonesPage
                     End If
                 Next
 
-                Dim newRow As Integer = rows.Add(rowVals)
+                Dim newRow As Integer = dgvTZMatrix.Rows.Add(rowVals)
                 dgvTZMatrix.Rows(newRow).Height = dgvTZMatrix.Rows(newRow).Height - 4
 
                 For j As Integer = 0 To dgvTZMatrix.Columns.Count - 1
@@ -124,7 +122,6 @@ Partial Public Class TimeZonesPage
                 Next
 
                 currentDateTime = DateAdd(DateInterval.Hour, 1, currentDateTime)
-                rows = Nothing
 
             Next
             ' Clearing the selection leaves no row highlighted until the mouse enters one.
