@@ -160,7 +160,7 @@ Partial Public Class TimeZonesPage
             Try
 
                 For index As Integer = 0 To .Rows.Count - 1
-                    ' The other form region on the active inspector must supply cells named
+                    ' The other form region on this page's inspector must supply cells named
                     ' dgvTimeZone, holding a system zone ID, and dgvLocation, which becomes the
                     ' header.
                     columnIndex = dgvTZMatrix.Columns.Add(.Rows(index).Cells("dgvTimeZone").Value, .Rows(index).Cells("dgvLocation").Value)
